@@ -36,9 +36,12 @@ Public Class ReadArcGridTests
         Dim answer As New Timer With {.Interval = 100}
         AddHandler answer.Tick, Sub() AnswerDialogs(path)
         answer.Start()
-        CType(form.Controls.Find("cmdGo", True)(0), Button).PerformClick()
-        answer.Dispose()
-        If path IsNot Nothing Then IO.File.Delete(path)
+        Try
+            CType(form.Controls.Find("cmdGo", True)(0), Button).PerformClick()
+        Finally
+            answer.Dispose()
+            If path IsNot Nothing Then IO.File.Delete(path)
+        End Try
         Return form.Controls.Find("txtOutput", True)(0).Text
     End Function
 
