@@ -57,8 +57,8 @@ Public Class ReadArcGrid
     End Function
 
     ''' <summary>
-    ''' Same token rules as GetWord, but at end of input it sets EndofFile and returns -9999.9
-    ''' instead of a number.
+    ''' Same token rules as GetWord; a number that ends at the end of input is returned, and when
+    ''' no number is left it sets EndofFile and returns -9999.9 instead.
     ''' </summary>
     Private Function GetNumber() As Double
         HoldString = ""
@@ -74,7 +74,7 @@ Public Class ReadArcGrid
                 End If
             End If
         Loop Until (IsTerminal And HoldString.Length > 0) Or EndofFile
-        If EndofFile Then Return -9999.9
+        If HoldString.Length = 0 Then Return -9999.9
         Return CDbl(HoldString)
     End Function
 
@@ -89,6 +89,7 @@ Public Class ReadArcGrid
         If MyFile.ShowDialog() = DialogResult.OK Then
             ArcGridFile = New IO.FileInfo(MyFile.FileName)
             InputString = ArcGridFile.OpenText
+            EndofFile = False
             txtOutput.Text = ArcGridFile.FullName + vbNewLine & vbNewLine
             If radArcGrid.Checked = True Then
                 HoldString = GetWord()

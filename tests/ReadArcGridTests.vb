@@ -102,4 +102,12 @@ Public Class ReadArcGridTests
         Assert.Null(warning)
     End Sub
 
+    <Fact>
+    Public Sub LastValueBeforeEndOfFileCountsAndNextGridReadsWhole()
+        Dim output = Analyse(Header & "cellsize 10" & vbLf & "NODATA_value -9999" & vbLf & "1 2 3" & vbLf & "4 -9999 6")
+        Assert.Contains(Table("Minimum:|1", "Maximum:|6", "Count:|5", "Mean:|3.2"), output)
+        Assert.EndsWith(Table("4|1|400|0.8|0.6", "5|0|400|0.8|0.8", "6|1|500|1|1"), output)
+        Assert.Contains(Table("Cellsize:|10", "Minimum:|1", "Maximum:|5", "Count:|4", "Mean:|4", "Std Dev:|2"), Analyse(Grid))
+    End Sub
+
 End Class
