@@ -5,8 +5,8 @@
 Public Class ReadArcGridTests
     Implements IDisposable
 
-    Const Header As String = "ncols 3" & vbLf & "nrows 2" & vbLf & "xllcorner 0" & vbLf & "yllcorner 0" & vbLf
-    Const Grid As String = Header & "cellsize 10" & vbLf & "NODATA_value -9999" & vbLf & "1 5 -9999" & vbLf & "5 -9999 5" & vbLf
+    Const Header As String = "ncols 3" & vbLf & "nrows 2" & vbLf & "xllcorner 0" & vbLf & "yllcorner 0" & vbLf & "cellsize 10" & vbLf & "NODATA_value -9999" & vbLf
+    Const Grid As String = Header & "1 5 -9999" & vbLf & "5 -9999 5" & vbLf
     Const Surfer As String = "DSAA" & vbLf & "3 2" & vbLf & "0 100" & vbLf & "0 50" & vbLf & "1 5" & vbLf & "1 5 1.70141e38" & vbLf & "5 1.70141e38 5" & vbLf
 
     Private ReadOnly form As New ReadArcGrid()
@@ -48,13 +48,14 @@ Public Class ReadArcGridTests
     Private Sub AnswerDialogs(path As String)
         For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToArray()
             Dim buttons = dialog.Controls.OfType(Of Button)()
+            Dim ok = buttons.FirstOrDefault(Function(b) b.Text = "OK")
             If dialog.Text = "Open" Then
                 Dim label = dialog.Controls.OfType(Of Label)().First(Function(l) l.Text = "File name:")
                 dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Top = label.Top).Text = path
                 buttons.First(Function(b) b.Text = If(path Is Nothing, "Cancel", "Open")).PerformClick()
-            ElseIf buttons.Any(Function(b) b.Text = "OK") Then
+            ElseIf ok IsNot Nothing Then
                 warning = dialog.Text
-                buttons.First(Function(b) b.Text = "OK").PerformClick()
+                ok.PerformClick()
             End If
         Next
     End Sub
@@ -83,7 +84,7 @@ Public Class ReadArcGridTests
 
     <Fact>
     Public Sub BarWidthPrintsMultiplesCountingSlotsSinceLastRowAndEmptyBoxGivesOne()
-        Dim values = Header & "cellsize 10" & vbLf & "NODATA_value -9999" & vbLf & "0 1 2" & vbLf & "4 8 -9999" & vbLf
+        Dim values = Header & "0 1 2" & vbLf & "4 8 -9999" & vbLf
         Dim output = Analyse(values, "2")
         Assert.EndsWith("=" & vbNewLine & Table("0|1|100|0.2|0", "2|2|300|0.6|0.25", "4|1|400|0.8|0.5", "6|0|400|0.8|0.75", "8|1|500|1|1"), output)
         output = Analyse(values, "")
@@ -104,7 +105,7 @@ Public Class ReadArcGridTests
 
     <Fact>
     Public Sub LastValueBeforeEndOfFileCountsAndNextGridReadsWhole()
-        Dim output = Analyse(Header & "cellsize 10" & vbLf & "NODATA_value -9999" & vbLf & "1 2 3" & vbLf & "4 -9999 6")
+        Dim output = Analyse(Header & "1 2 3" & vbLf & "4 -9999 6")
         Assert.Contains(Table("Minimum:|1", "Maximum:|6", "Count:|5", "Mean:|3.2"), output)
         Assert.EndsWith(Table("4|1|400|0.8|0.6", "5|0|400|0.8|0.8", "6|1|500|1|1"), output)
         Assert.Contains(Table("Cellsize:|10", "Minimum:|1", "Maximum:|5", "Count:|4", "Mean:|4", "Std Dev:|2"), Analyse(Grid))
