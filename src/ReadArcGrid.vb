@@ -80,7 +80,7 @@ Public Class ReadArcGrid
 
     Private Sub cmdGo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGo.Click
         If Char.IsNumber(txtBarWidth.Text) Then
-            barWidth = System.Convert.ToInt32(txtBarWidth.Text)
+            barWidth = Math.Max(1, Int(Val(txtBarWidth.Text)))
         Else
             barWidth = 1
         End If
