@@ -163,9 +163,9 @@ Public Class ReadArcGrid
             zStd = Math.Sqrt((zStd - ZMean * ZMean / nPoints) / (nPoints - 1))
             ZMean = ZMean / nPoints
             Dim relief As Single = CSng(zMax - zMin)
-            ' Rounds zMax up to a multiple of barWidth; with width 10 and zMax 123.4, 12.34 +
-            ' 0.999 becomes 13, giving 130.
-            Dim binMax As Single = CSng(barWidth * System.Convert.ToInt32((zMax / barWidth) + 0.999))
+            ' Rounds zMax up to a multiple of barWidth; with width 10 and zMax 123.4, 12.34
+            ' becomes 13, giving 130.
+            Dim binMax As Single = CSng(barWidth * Math.Ceiling(zMax / barWidth))
             ' One slot per unit of elevation above zMin, not per bar.
             ReDim Bins(binMax - zMin)
             Dim Bin2 As Integer
@@ -198,7 +198,7 @@ Public Class ReadArcGrid
             ' running total of all rows printed.
             Dim cumHeight As Single = 0
             Dim cumNumPtsHigher As Double = 0
-            For Bin = 0 To binMax - zMin - 1
+            For Bin = 0 To binMax - zMin
                 zTemp = zMin + Bin
                 cumHeight = cumHeight + Bins(Bin)
                 ' A row is printed only at multiples of barWidth, so each row's count covers every

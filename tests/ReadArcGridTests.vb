@@ -88,6 +88,7 @@ Public Class ReadArcGridTests
         Dim output = Analyse(values, "2")
         Assert.EndsWith("=" & vbNewLine & Table("0|1|100|0.2|0", "2|2|300|0.6|0.25", "4|1|400|0.8|0.5", "6|0|400|0.8|0.75", "8|1|500|1|1"), output)
         Assert.EndsWith(Table("6|0|400|0.8|0.75", "8|1|500|1|1"), Analyse(values, "2.5"))
+        Assert.EndsWith(Table("4|1|400|0.8|0.8", "6|1|500|1|1.2"), Analyse(values.Replace("8", "5"), "2"))
         output = Analyse(values, "")
         Assert.Contains("=" & vbNewLine & Table("0|1|100|0.2|0", "1|1|200|0.4|0.125", "2|1|300|0.6|0.25", "3|0|300|0.6|0.375"), output)
         Assert.EndsWith(Table("7|0|400|0.8|0.875", "8|1|500|1|1"), output)
