@@ -39,7 +39,7 @@ Public Class ReadArcGrid
 
     ''' <summary>
     ''' Skips leading tabs, line breaks, spaces and commas, then returns the next run of other
-    ''' characters.
+    ''' characters, or what is read before the end of input.
     ''' </summary>
     Private Function GetWord() As String
         HoldString = ""
@@ -48,11 +48,11 @@ Public Class ReadArcGrid
             NextChar = InputString.Read
             IsTerminal = (NextChar = 9) Or _
                 (NextChar = 10) Or (NextChar = 13) Or (NextChar = 32) Or _
-                (NextChar = 44)
+                (NextChar = 44) Or (NextChar < 0)
             If (Not IsTerminal) Then
                 HoldString = HoldString + Chr(NextChar)
             End If
-        Loop Until IsTerminal And (HoldString.Length > 0)
+        Loop Until IsTerminal And (HoldString.Length > 0 Or NextChar < 0)
         Return HoldString
     End Function
 

@@ -99,6 +99,8 @@ Public Class ReadArcGridTests
     Public Sub WrongFormatWarnsWithoutStatisticsAndCancelChangesNothing()
         Assert.DoesNotContain("Cellsize:", Analyse(Surfer))
         Assert.Equal("Input does not appear to be in ASCII ArcGrid format!", warning)
+        Analyse("")
+        Assert.Equal("Input does not appear to be in ASCII ArcGrid format!", warning)
         Assert.DoesNotContain("Cellsize:", Analyse(Grid, choice:="RadSurfer"))
         Assert.Equal("Input does not appear to be in ASCII Surfer grid format!", warning)
         Dim output = Analyse(Grid)
