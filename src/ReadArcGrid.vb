@@ -96,6 +96,7 @@ Public Class ReadArcGrid
                 HoldString = HoldString.ToUpper
                 If Not (HoldString = "NCOLS") Then
                     MessageBox.Show("The file does not begin with ""ncols"", the usual starting string of ASCII ArcGrid datasets.", "Input does not appear to be in ASCII ArcGrid format!", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
+                    InputString.Close()
                     Exit Sub
                 End If
                 ncols = CInt(GetNumber)
@@ -120,6 +121,7 @@ Public Class ReadArcGrid
                 HoldString = HoldString.ToUpper
                 If Not (HoldString = "DSAA") Then
                     MessageBox.Show("The file does not begin with ""DSAA"", the usual starting string of ASSCII Surfer grid datasets.", "Input does not appear to be in ASCII Surfer grid format!", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly)
+                    InputString.Close()
                     Exit Sub
                 End If
                 ncols = CInt(GetNumber)
@@ -158,6 +160,7 @@ Public Class ReadArcGrid
                     End If
                 Next
             Next
+            InputString.Close()
             ' This uses the raw sum, so it must run before ZMean is divided; for 1, 2, 3 the sum
             ' is 6, the sum of squares 14, and (14 - 36/3)/2 = 1.
             zStd = Math.Sqrt((zStd - ZMean * ZMean / nPoints) / (nPoints - 1))
