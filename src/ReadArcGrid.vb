@@ -197,22 +197,22 @@ Public Class ReadArcGrid
                     "Elev Relief Ratio:" & vbTab & (ZMean - zMin) / relief & vbTab & vbNewLine & vbNewLine & _
                     "Elev" & vbTab & "count" & vbTab & "number of points lower" & vbTab & "prop area lower" & vbTab & "prop elev" & vbNewLine & "==========================================================================" & vbNewLine
             End With
-            ' cumHeight counts the unit slots since the last printed row; cumNumPtsHigher is the
+            ' cumHeight counts the unit slots since the last printed row; cumNumPtsLower is the
             ' running total of all rows printed.
             Dim cumHeight As Single = 0
-            Dim cumNumPtsHigher As Double = 0
+            Dim cumNumPtsLower As Double = 0
             For Bin = 0 To binMax - zMin
                 zTemp = zMin + Bin
                 cumHeight = cumHeight + Bins(Bin)
                 ' A row is printed only at multiples of barWidth, so each row's count covers every
                 ' unit slot since the previous row.
                 If Math.Round(zTemp) Mod barWidth = 0 Then
-                    cumNumPtsHigher = cumNumPtsHigher + cumHeight
+                    cumNumPtsLower = cumNumPtsLower + cumHeight
                     With txtOutput
                         ' The third column scales the point count by cell area; the fourth and
                         ' fifth are the proportions of points and of relief.
                         .Text = .Text & _
-                            Convert.ToInt32(zTemp) & vbTab & cumHeight & vbTab & cumNumPtsHigher * cellsize * cellsize & vbTab & cumNumPtsHigher / nPoints & vbTab & (zTemp - zMin) / (zMax - zMin) & vbNewLine
+                            Convert.ToInt32(zTemp) & vbTab & cumHeight & vbTab & cumNumPtsLower * cellsize * cellsize & vbTab & cumNumPtsLower / nPoints & vbTab & (zTemp - zMin) / (zMax - zMin) & vbNewLine
                     End With
                     cumHeight = 0
                 End If
