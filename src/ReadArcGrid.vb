@@ -135,9 +135,9 @@ Public Class ReadArcGrid
                 ' Surfer extents run from the first node to the last, so ncols nodes span ncols -
                 ' 1 spacings; for example 0 to 100 over 11 columns gives 10.
                 cellsize = (SurfXMax - SurfXMin) / (ncols * 1.0 - 1.0)
-                ' Surfer headers have no NODATA field, so the fixed blank value also held in
-                ' SurfMissing marks empty cells.
-                NODATA = 1.70141E+38
+                ' Surfer headers have no NODATA field, so the fixed blank value SurfMissing marks
+                ' empty cells.
+                NODATA = SurfMissing
             End If
             nPoints = 0
             ReDim z(ncols - 1, nrows - 1)
