@@ -134,7 +134,7 @@ Public Class ReadArcGrid
                 surfZMax = GetNumber()
                 ' Surfer extents run from the first node to the last, so ncols nodes span ncols -
                 ' 1 spacings; for example 0 to 100 over 11 columns gives 10.
-                cellsize = (SurfXMax - SurfXMin) / (ncols * 1.0 - 1.0)
+                cellsize = (SurfXMax - SurfXMin) / (ncols - 1)
                 ' Surfer headers have no NODATA field, so the fixed blank value SurfMissing marks
                 ' empty cells.
                 NODATA = SurfMissing
@@ -177,7 +177,7 @@ Public Class ReadArcGrid
                     zTemp = z(col, row)
                     ' z holds Singles, so NODATA is narrowed the same way before comparing, or
                     ' no-data cells would never match.
-                    If CSng(zTemp) <> CSng(NODATA) Then
+                    If zTemp <> CSng(NODATA) Then
                         ' CInt rounds the offset to the nearest whole unit.
                         Bin2 = CInt(zTemp - zMin)
                         Bins(Bin2) = Bins(Bin2) + 1
