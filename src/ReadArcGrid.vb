@@ -171,7 +171,7 @@ Public Class ReadArcGrid
             Dim binMax As Single = CSng(barWidth * Math.Ceiling(zMax / barWidth))
             ' One slot per unit of elevation above zMin, not per bar.
             ReDim Bins(binMax - zMin)
-            Dim Bin2 As Integer
+            Dim slot As Integer
             For row = 0 To nrows - 1
                 For col = 0 To ncols - 1
                     zTemp = z(col, row)
@@ -179,8 +179,8 @@ Public Class ReadArcGrid
                     ' no-data cells would never match.
                     If zTemp <> CSng(NODATA) Then
                         ' CInt rounds the offset to the nearest whole unit.
-                        Bin2 = CInt(zTemp - zMin)
-                        Bins(Bin2) = Bins(Bin2) + 1
+                        slot = CInt(zTemp - zMin)
+                        Bins(slot) = Bins(slot) + 1
                     End If
                 Next
             Next
