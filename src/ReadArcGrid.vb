@@ -1,9 +1,9 @@
+''' <summary>
+''' Form that reads an ASCII ArcGrid or Surfer grid, computes elevation statistics, and lists a
+''' histogram and hypsometric curve as tab-separated text.
+''' </summary>
 Public Class ReadArcGrid
 
-    ''' <summary>
-    ''' Form that reads an ASCII ArcGrid or Surfer grid, computes elevation statistics, and lists a
-    ''' histogram and hypsometric curve as tab-separated text.
-    ''' </summary>
     Dim Bin, col, ncols, nPoints, nrows, row As Integer
     Dim xllcorner, yllcorner, cellsize As Double
     Dim SurfMissing As Double = 1.70141E+38
